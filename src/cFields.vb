@@ -335,3 +335,14 @@ End Class
 Public Class cViewFields
     Public dicList As New Collection
 End Class
+
+Public Class cSelectedField
+    Public FieldName As String
+    Public FieldCaption As String
+    Public FieldTable As String
+    Public FieldType As String
+    Public PK_FK As String
+    Public IndexField As Integer
+    Public FunctionName As String
+    Public AllRelatedTables As String
+End Class
