@@ -636,7 +636,7 @@ L0:
         Dim blnChartingMode As Boolean = False
         Dim colHierarchies As New cViewFields
         Dim colMeasures As New cViewFields
-        ' Empty when the file has no VIEWSCHEMA. A path ending in "rsdata", in any case, is taken
+        ' Empty when the file has no VIEWSCHEMA. A path ending in "offlinecube", in any case, is taken
         ' as an offline cube file and opened with ShowOpenOfflineCubeFile. In offline mode any
         ' other path is ignored and the current cube is used as it is.
         Dim strDBPath As String = ""
@@ -716,7 +716,7 @@ L0:
 450:        xmlDoc = Nothing
 460:        Dim blnReloadDB As Boolean = False
 
-480:        If IsOfflineCubeMode = False And Not Microsoft.VisualBasic.Right(LCase(strDBPath), 6) = "rsdata" Then
+480:        If IsOfflineCubeMode = False And Not Microsoft.VisualBasic.Right(LCase(strDBPath), 11) = "offlinecube" Then
 490:            If objSelectedFields Is Nothing Then
 500:                blnReloadDB = True
 510:            Else
@@ -757,8 +757,8 @@ L0:
                 End If
 810:        Else
 820:            If Not strDBPath = "" Then
-                    'Table from offline rsdata file
-830:                If Microsoft.VisualBasic.Right(LCase(strDBPath), 6) = "rsdata" Then
+                    'Table from offline cube file
+830:                If Microsoft.VisualBasic.Right(LCase(strDBPath), 11) = "offlinecube" Then
 840:                    If Not ShowOpenOfflineCubeFile(strDBPath) Then
 850:                        MsgBox("This OLAP report can't be opened because the offline cube from which the report was created, is not available!" & vbCrLf & vbCrLf & "Offline Cube: " & strDBPath, MsgBoxStyle.Critical, "OLAP Statistics and Reporting")
 860:                        GoTo Terminating
@@ -895,7 +895,7 @@ L0:
 311:            strReportFileName = frmReportName.strReportName
 312:            frmReportName.Dispose()
 
-320:            strFullReportPath = GetOSAViewsFolder() & strReportFileName & ".olapreport"
+320:            If strReportFileName <> "" Then strFullReportPath = GetOSAViewsFolder() & strReportFileName & ".olapreport"
 
                 'Check if a previous file exist with the same name and delete it
 330:            If My.Computer.FileSystem.FileExists(strFullReportPath) Then

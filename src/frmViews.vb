@@ -42,7 +42,7 @@ Public Class frmViews
                 ' In offline cube mode every file is listed; otherwise only files whose schema
                 ' gave both a database path and a table name.
                 If IsOfflineCubeMode = True Or (strDBPath <> "" And strTableName <> "") Then
-171:                lvi = lv.Items.Add(strFileInDir, Microsoft.VisualBasic.Left(fncGetFileName(strFileInDir), Len(strFileInDir) - 4), "view")
+171:                lvi = lv.Items.Add(strFileInDir, fncGetFileNameWithoutExtension(fncGetFileName(strFileInDir)), "view")
                     ' The full path is kept in the tag because Load and Remove read it back from
                     ' there.
                     lvi.Tag = strFileInDir
