@@ -1022,7 +1022,7 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
     End Sub
 
     ''' <summary>
-    ''' Shuts down by dropping the child forms, clearing state and layout, emptying the structure
+    ''' Shuts down by saving the layout and settings, dropping the child forms, clearing state and layout, emptying the structure
     ''' trees, detaching the data, and disposing the grid, chart, cube and form. Assigning Nothing
     ''' to a default form instance disposes it, and the next use creates a fresh one. On Error
     ''' Resume Next lets each step run even if an earlier one fails.
@@ -1030,6 +1030,10 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
     Private Sub SubEnd()
         'Handle some Error
         On Error Resume Next
+
+        'Disposing the form raises no FormClosing, so save the layout and settings here
+        SaveUISettings()
+        SaveSettingsToRegistry()
 
         'Close all child forms
         If Not frmErrorReport Is Nothing Then

@@ -95,4 +95,37 @@ Public MustInherit Class Fixture
         UI.AssertAnswered()
         Return Main
     End Function
+    ''' <summary>Runs a command of the control's own structure tree menu on a node.</summary>
+    Protected Shared Sub Tree(control As TCustomOLAPControl, parentNode As String, node As String, command As String)
+        Dim t = control.CubeStructureTree
+        t.SelectedNode = t.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = parentNode) _
+            .Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = node)
+        t.ContextMenuStrip.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = command).PerformClick()
+    End Sub
+
+    ''' <summary>Region on rows and the Amount measure shown, through the structure tree.</summary>
+    Protected Shared Sub RegionByAmount(control As TCustomOLAPControl)
+        Tree(control, "Available Fields", "Region", "Add to Rows")
+        Tree(control, "Measures", "Amount", "Show Measure")
+    End Sub
+
+    ''' <summary>What the control's grid shows: the headers, then each row, cells joined by ";".</summary>
+    Protected Shared Function Shown(control As Control) As String()
+        Dim g = UI.AllControls(control).OfType(Of DataGridView)().Single()
+        Dim lines As New List(Of String) From {String.Join(";", g.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.HeaderText))}
+        For Each r As DataGridViewRow In g.Rows
+            lines.Add(String.Join(";", r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value))))
+        Next
+        Return lines.ToArray()
+    End Function
+
+    ''' <summary>A report view file as SaveCustomReport writes it.</summary>
+    Protected Shared Function WriteView(file As String, db As String, table As String, source As String,
+                                        dimension As String, measure As String) As String
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        IO.File.WriteAllText(file, "<?xml version=""1.0""?><OSAVIEW><VIEWSCHEMA><DB>" & db & "</DB><Table>" & table &
+            "</Table><Source>" & source & "</Source></VIEWSCHEMA><DIMENSIONS><DIMENSION>" & dimension &
+            "</DIMENSION></DIMENSIONS><MEASURES><MEASURE>" & measure & "</MEASURE></MEASURES></OSAVIEW>")
+        Return file
+    End Function
 End Class
