@@ -1022,10 +1022,10 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
     End Sub
 
     ''' <summary>
-    ''' Shuts down by saving the layout and settings, dropping the child forms, clearing state and layout, emptying the structure
-    ''' trees, detaching the data, and disposing the grid, chart, cube and form. Assigning Nothing
-    ''' to a default form instance disposes it, and the next use creates a fresh one. On Error
-    ''' Resume Next lets each step run even if an earlier one fails.
+    ''' Shuts down by saving the layout and settings, dropping the child forms, clearing state and
+    ''' layout, emptying the structure trees, detaching the data, and disposing the grid, chart,
+    ''' cube and form. Assigning Nothing to a default form instance disposes it, and the next use
+    ''' creates a fresh one. On Error Resume Next lets each step run even if an earlier one fails.
     ''' </summary>
     Private Sub SubEnd()
         'Handle some Error
