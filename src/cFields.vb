@@ -37,7 +37,7 @@ Public Class cSelectedFields
 140:
             ElseIf InStr(f, "Table:=") > 0 Then
 150:            TableName = Replace(f, "Table:=", "")
-            Else
+            ElseIf f <> "" Then
 160:            arr = Split(f, ";")
 
 170:            newSelectedField = New cSelectedField
@@ -54,6 +54,7 @@ Public Class cSelectedFields
 260:                    .IndexField = 0
 270:                    Err.Clear()
                     End If
+                    On Error GoTo L0
 
 
 290:                .FunctionName = arr(6)

@@ -40,7 +40,8 @@ Module modGlobal
         'Check if the string cannot identify more than one directory
         Dim i
         ' Scanning from the end makes the last separator win: "C:\a\b.txt" gives "b.txt", and a
-        ' path ending in a slash gives "".
+        ' path ending in a slash gives "". A name with no separator comes back whole.
+        fncGetFileName = strLocation
         For i = Len(strLocation) To 1 Step -1
             If (Mid(strLocation, i, 1) = "\") Or (Mid(strLocation, i, 1) = "/") Then
                 'We've found a back or front slash. The file name is from this back slash to the end of the string.

@@ -10,19 +10,21 @@ Public Class CubeTests
     Public Sub LoadFromFavoritesListsTheSchemaAndBuildsTheCube()
         MakeDatabase()
         WriteSchema(AmountLine, RegionLine, DateLine, DoubleLine, PlaceLine)
+        ' A database named without a folder is listed under that name.
+        File.WriteAllText(Path.Combine(AppFolder, "bare.olapschema"), "DB:=sales.mdb" & vbCrLf & "Table:=Orders", System.Text.Encoding.Unicode)
         OpenMain()
-        Dim listed As String = ""
+        Dim listed As String() = Nothing
         UI.Expect(Sub(f)
                       Dim fav = CType(f, frmFavorites)
-                      Dim item = fav.lv.Items(0)
-                      listed = fav.lv.Items.Count & ":" & item.Text & "|" & item.SubItems(1).Text & "|" & item.SubItems(2).Text
-                      item.Selected = True
+                      Dim items = fav.lv.Items.Cast(Of ListViewItem)()
+                      listed = items.Select(Function(i) i.Text & "|" & i.SubItems(1).Text & "|" & i.SubItems(2).Text).ToArray()
+                      items.First(Function(i) i.SubItems(2).Text = DBPath).Selected = True
                       UI.Click(fav, "Load Cube")
                   End Sub)
         Main.tsOpenSchema.PerformClick()
         UI.AssertAnswered()
 
-        Assert.That(listed, [Is].EqualTo("1:sales.mdb|Orders|" & DBPath))
+        Assert.That(listed, [Is].EquivalentTo({"sales.mdb|Orders|" & DBPath, "sales.mdb|Orders|sales.mdb"}))
         Assert.That(Main.TolapCube1.Active, [Is].True)
         Dim grid = Main.TolapGrid1
         Assert.That(grid.Measures.Cast(Of TMeasure)().Select(Function(m) m.DisplayName), [Is].EquivalentTo({"Count", "Amount", "Double"}))
@@ -88,6 +90,16 @@ Public Class CubeTests
         two.FromString(SchemaText("Amount;Amount;Orders;Number;Orders.CustID:Customers.ID|Orders.RegionID:Regions.ID;0;Sum;Orders,Customers,Regions"))
         Assert.That(two.SQL, [Is].EqualTo("SELECT [Orders].[Amount] as [Amount] FROM [Orders],[Customers],[Regions] " &
             "WHERE [Orders].[CustID]=[Customers].[ID] and [Orders].[RegionID]=[Regions].[ID]"))
+
+        ' A trailing empty line is no field; a short field line is reported and not added.
+        Dim trailing As New cSelectedFields
+        trailing.FromString(SchemaText(AmountLine) & vbCrLf)
+        Assert.That(trailing.SQL, [Is].EqualTo("SELECT [Orders].[Amount] as [Amount] FROM [Orders],[Customers] WHERE [Orders].[CustID]=[Customers].[ID]"))
+        Dim shortLine As New cSelectedFields
+        UI.Expect(UI.Message("Close"))
+        shortLine.FromString(SchemaText(AmountLine, "Region;Region;Customers"))
+        UI.AssertAnswered()
+        Assert.That(shortLine.dicList.Count, [Is].EqualTo(1))
     End Sub
 
     <Test>
