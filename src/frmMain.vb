@@ -1424,9 +1424,9 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 
     ''' <summary>
     ''' Saves the active cube to a file the user picks. It returns "" without a dialog when the cube
-    ''' is inactive, and otherwise the dialog's FileName, which the callers ignore. Both modes use
-    ''' the .offlinecube extension and differ only in filter caption and save call, so the file name
-    ''' does not show which format it holds.
+    ''' is inactive or the dialog is cancelled, and otherwise the chosen file name, which the callers
+    ''' ignore. Both modes use the .offlinecube extension and differ only in filter caption and save
+    ''' call, so the file name does not show which format it holds.
     ''' </summary>
     Private Function ShowSaveOfflineCubeToFile(Optional ByVal blnUnCompressed As Boolean = False) As String
         'Handle Some Errors
@@ -1444,8 +1444,9 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 40:         .FilterIndex = 0
 50:
 60:         .OverwritePrompt = True
-70:         .ShowDialog()
-80:         s1 = CStr(.FileName)
+70:         If .ShowDialog() = DialogResult.OK Then
+80:             s1 = CStr(.FileName)
+            End If
         End With
 100:    ShowSaveOfflineCubeToFile = CStr(s1)
 
@@ -1480,8 +1481,9 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 40:             .FilterIndex = 0
 50:             .Multiselect = False
 60:
-70:             .ShowDialog()
-80:             s1 = CStr(.FileName)
+70:             If .ShowDialog() = DialogResult.OK Then
+80:                 s1 = CStr(.FileName)
+                End If
             End With
         Else
 81:         s1 = strCubeFilePath
@@ -1532,8 +1534,9 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 40:         .FilterIndex = 0
 50:         .Multiselect = False
 60:
-70:         .ShowDialog()
-80:         strSelectedFilePath = CStr(.FileName)
+70:         If .ShowDialog() = DialogResult.OK Then
+80:             strSelectedFilePath = CStr(.FileName)
+            End If
         End With
 
 100:    If strSelectedFilePath <> "" Then
@@ -1560,8 +1563,9 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 40:         .FilterIndex = 0
 50:
 60:         .OverwritePrompt = True
-70:         .ShowDialog()
-80:         s1 = CStr(.FileName)
+70:         If .ShowDialog() = DialogResult.OK Then
+80:             s1 = CStr(.FileName)
+            End If
         End With
 
 100:    ShowSaveReportViewToFile = CStr(s1)
@@ -1603,11 +1607,12 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 
     ''' <summary>
     ''' Writes "family,size,style,unit", with style and unit as numbers. For example, Arial 9 point
-    ''' Bold in GraphicsUnit.Point gives "Arial,9,1,3". The size comes from SizeInPoints, while the
-    ''' unit is the font's own unit.
+    ''' Bold in GraphicsUnit.Point gives "Arial,9,1,3", and 8.25 points is written "8.25" whatever the
+    ''' system's decimal separator. The size comes from SizeInPoints, while the unit is the font's
+    ''' own unit.
     ''' </summary>
     Private Function FontToString(ByVal oFont As Font) As String
-        FontToString = CType(oFont.FontFamily.Name & "," & oFont.SizeInPoints & "," & CInt(oFont.Style) & "," & oFont.Unit, String)
+        FontToString = CType(oFont.FontFamily.Name & "," & oFont.SizeInPoints.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & CInt(oFont.Style) & "," & oFont.Unit, String)
     End Function
 
     ''' <summary>
@@ -1617,7 +1622,7 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
     ''' </summary>
     Private Function GetFontFromString(ByVal strFontString As String) As Font
         Dim oTemp As Object = Split(strFontString, ",")
-        Dim objFont As New System.Drawing.Font(CStr(oTemp(0)), CSng(oTemp(1)), CType(CInt(oTemp(2)), FontStyle), CType(CInt(oTemp(3)), GraphicsUnit))
+        Dim objFont As New System.Drawing.Font(CStr(oTemp(0)), CSng(Val(oTemp(1))), CType(CInt(oTemp(2)), FontStyle), CType(CInt(oTemp(3)), GraphicsUnit))
         GetFontFromString = objFont
     End Function
 

@@ -12,6 +12,12 @@ Public Class OfflineCubeTests
         UI.AssertAnswered()
         Assert.That(File.ReadAllBytes(packed).Take(2), [Is].EqualTo({&H1F, &H8B}))
         Assert.That(File.ReadAllText(plain), Does.Contain("North").And.Contain("Amount"))
+        ' Cancel on the next save leaves the earlier file alone.
+        File.WriteAllText(plain, "kept")
+        UI.Expect(UI.Message("Cancel"))
+        Main.SaveCubeUncompressedToolStripMenuItem.PerformClick()
+        UI.AssertAnswered()
+        Assert.That(File.ReadAllText(plain), [Is].EqualTo("kept"))
 
         Main.CloseCubeToolStripMenuItem.PerformClick()
         File.Delete(packed)

@@ -6,8 +6,19 @@ Public Class SettingsTests
     ''' <summary>Exit writes the layout files and export settings; the next start reads them back.</summary>
     <Test>
     Public Sub ExitSavesLayoutAndExportSettingsForTheNextStart()
+        ' A decimal comma must not split a font size.
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            SaveAndReadBack()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    Private Sub SaveAndReadBack()
         OpenMain()
-        Dim font As New Font(FontFamily.GenericSerif, 11, FontStyle.Bold)
+        Dim font As New Font(FontFamily.GenericSerif, 8.25, FontStyle.Bold)
         With Main.TolapGrid1.OLAPExport.Options
             .Title = "Quarterly"
             .CellDataView.Font = font
