@@ -31,6 +31,8 @@ Public Class frmViews
 180:    For Each strFileInDir In My.Computer.FileSystem.GetFiles(viewdir)
 190:        If LCase(Microsoft.VisualBasic.Right(strFileInDir, 10)) = "olapreport" Then
 200:            totalOlapFiles = totalOlapFiles + 1
+                strDBPath = ""
+                strTableName = ""
                 CheckXMLViewFile(strFileInDir, strDBPath, strTableName)
 
                 If IsOfflineCubeMode = False Then

@@ -63,6 +63,7 @@ Module mRegistry
                 End If
                 ' Write the requested value.
                 Key.SetValue(ValueName, Value)
+                Key.Close()
                 ' return True for success
                 WriteToRegistry = True
             End If
@@ -139,6 +140,7 @@ Module mRegistry
                 ' we succeeded in opening it.
                 ' try to get the requested value
                 strVal = RegKey.GetValue(ValueName)
+                RegKey.Close()
             End If
 
         Catch e As Exception
@@ -192,6 +194,7 @@ Module mRegistry
         RegKey = HiveKey.OpenSubKey(Key)
         If (Not (RegKey Is Nothing)) Then
             ' Yup, key exists
+            RegKey.Close()
             Return True
         End If
 

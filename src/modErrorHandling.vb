@@ -14,14 +14,15 @@ Module modErrorHandling
         On Error GoTo ErrorHandler
 
         ' The caller's error details arrive as arguments, so Err can be reset before this handler
-        ' does its own work.
+        ' does its own work; only its Source is kept first.
+        Dim strErrorSource As String = Err.Source
         Err.Clear()
 
         Dim strErrorMessage1 As String
 
         strErrorMessage1 = "At Line: " & intErrorLine & vbNewLine
         strErrorMessage1 = strErrorMessage1 & "In Function: " & strSubRoutine & vbNewLine
-        strErrorMessage1 = strErrorMessage1 & "Source: " & Err.Source & vbNewLine
+        strErrorMessage1 = strErrorMessage1 & "Source: " & strErrorSource & vbNewLine
         strErrorMessage1 = strErrorMessage1 & "Exception Number: " & intErrorNumber & vbNewLine
         strErrorMessage1 = strErrorMessage1 & "Exception Description: " & strErrorDescription & vbNewLine
         strErrorMessage1 = strErrorMessage1 & "OS:" & My.Computer.Info.OSVersion & " (" & My.Computer.Info.OSPlatform & ")" & vbNewLine & vbNewLine
@@ -68,12 +69,12 @@ ErrorHandler:
                 On Error Resume Next
                 .Save()
 11230:          .Display()
-                Err.Clear()
             End With
 11250:      oMsg = Nothing
 11270:      If Err.Number Then
 11280:          MsgBox("Failed to send error email using MS Outlook!", MsgBoxStyle.Critical, _
                        "OLAP Statistics and Reporting")
+                Err.Clear()
             End If
         End If
         oMsg = Nothing

@@ -60,11 +60,11 @@ Module modGlobal
         'Next lines is error catching...
         On Error Resume Next
 
-        ' Cuts at the last dot in the whole string and keeps any folder part, so
-        ' "C:\a\report.v2.xml" gives "C:\a\report.v2". With no dot, InStrRev returns 0 and the
-        ' input comes back unchanged.
+        ' Cuts at the last dot after the last separator and keeps any folder part, so
+        ' "C:\a\report.v2.xml" gives "C:\a\report.v2". With no dot in the file name the input
+        ' comes back unchanged.
         Dim intPos As Integer = InStrRev(strLocation, ".")
-        If intPos > 0 Then
+        If intPos > InStrRev(strLocation, "\") And intPos > InStrRev(strLocation, "/") Then
             Dim strWithoutExt As String = Left(strLocation, intPos - 1)
             fncGetFileNameWithoutExtension = strWithoutExt
 
