@@ -217,9 +217,9 @@ Namespace RadarSoft.WinForms.Desktop
         Public ReadOnly Property Hierarchies As New List(Of TCubeHierarchy)
     End Class
 
-    ''' <summary>The measures of a cube; clearing them empties the controls the cube feeds.</summary>
-    Public Class TCubeMeasures
-        Inherits Collection(Of TCubeMeasure)
+    ''' <summary>The measures or dimensions of a cube; clearing them empties the controls the cube feeds.</summary>
+    Public Class TCubeItems(Of T)
+        Inherits Collection(Of T)
         Private ReadOnly m_Cube As TOLAPCube
 
         Friend Sub New(cube As TOLAPCube)
@@ -230,28 +230,6 @@ Namespace RadarSoft.WinForms.Desktop
             MyBase.ClearItems()
             m_Cube.NotifyStructureChanged()
         End Sub
-    End Class
-
-    ''' <summary>The dimensions of a cube; clearing them empties the controls the cube feeds.</summary>
-    Public Class TCubeDimensions
-        Inherits Collection(Of TCubeDimension)
-        Private ReadOnly m_Cube As TOLAPCube
-
-        Friend Sub New(cube As TOLAPCube)
-            m_Cube = cube
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            MyBase.ClearItems()
-            m_Cube.NotifyStructureChanged()
-        End Sub
-
-        Friend Function Find(displayName As String) As TCubeDimension
-            For Each d As TCubeDimension In Me
-                If d.DisplayName = displayName Then Return d
-            Next
-            Return Nothing
-        End Function
     End Class
 
     ''' <summary>
@@ -271,12 +249,12 @@ Namespace RadarSoft.WinForms.Desktop
         Friend Event DataChanged As EventHandler
 
         Public Sub New()
-            Measures = New TCubeMeasures(Me)
-            Dimensions = New TCubeDimensions(Me)
+            Measures = New TCubeItems(Of TCubeMeasure)(Me)
+            Dimensions = New TCubeItems(Of TCubeDimension)(Me)
         End Sub
 
-        Public ReadOnly Property Measures As TCubeMeasures
-        Public ReadOnly Property Dimensions As TCubeDimensions
+        Public ReadOnly Property Measures As TCubeItems(Of TCubeMeasure)
+        Public ReadOnly Property Dimensions As TCubeItems(Of TCubeDimension)
 
         Public Property DataSource As DataTable
             Get
@@ -340,7 +318,7 @@ Namespace RadarSoft.WinForms.Desktop
         End Function
 
         Private Function AddToDimension(dimension As String, h As TCubeHierarchy) As TCubeHierarchy
-            Dim d As TCubeDimension = Dimensions.Find(dimension)
+            Dim d As TCubeDimension = Dimensions.FirstOrDefault(Function(x) x.DisplayName = dimension)
             If d Is Nothing Then
                 d = New TCubeDimension(dimension)
                 Dimensions.Add(d)
@@ -351,7 +329,7 @@ Namespace RadarSoft.WinForms.Desktop
 
         ''' <summary>Looks in the named dimension first, then in the whole cube.</summary>
         Private Function FindHierarchy(dimension As String, name As String) As TCubeHierarchy
-            Dim d As TCubeDimension = Dimensions.Find(dimension)
+            Dim d As TCubeDimension = Dimensions.FirstOrDefault(Function(x) x.DisplayName = dimension)
             If d IsNot Nothing Then
                 For Each h As TCubeHierarchy In d.Hierarchies
                     If h.DisplayName = name Then Return h
