@@ -18,6 +18,9 @@ Module Program
         runner.Load(GetType(Program).Assembly, settings)
         Dim result As ITestResult = runner.Run(New Listener, TestFilter.Empty)
         Out.WriteLine(result.PassCount & " passed, " & result.FailCount & " failed")
+        ' Mono's registry starts a 3 s flush timer for every key written and closed. Let them run out:
+        ' Mono can abort its timer thread in the middle of sorting them at exit and then crash.
+        Threading.Thread.Sleep(3500)
         Return If(result.FailCount = 0 AndAlso result.PassCount > 0, 0, 1)
     End Function
 
