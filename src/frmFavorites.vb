@@ -63,11 +63,11 @@ hell:
         On Error GoTo hell
 
 90:     Dim arrLines As Object = Split(StringToParse, vbCrLf)
-110:    For Each zzz As Object In arrLines 'run over each line
-120:        If InStr(CStr(zzz), "DB:=") > 0 Then
-130:            strDB = Replace(CStr(zzz), "DB:=", "")
-140:        ElseIf InStr(CStr(zzz), "Table:=") > 0 Then
-150:            strFactTable = Replace(CStr(zzz), "Table:=", "")
+110:    For Each strLine As String In arrLines 'run over each line
+120:        If InStr(strLine, "DB:=") > 0 Then
+130:            strDB = Replace(strLine, "DB:=", "")
+140:        ElseIf InStr(strLine, "Table:=") > 0 Then
+150:            strFactTable = Replace(strLine, "Table:=", "")
             End If
         Next
 

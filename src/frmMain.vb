@@ -71,7 +71,7 @@ Public Class frmMain
     ''' the whole line is taken as one schema file path and loaded.
     ''' </summary>
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim s1 As String = ""
+        Dim strCommandLine As String = ""
 70:
 80:
 90:
@@ -85,10 +85,10 @@ Public Class frmMain
         On Error GoTo L0
 
         'Catch the Command line
-110:    s1 = Command()
-130:    If s1 <> "" Then
-131:        s1 = DecodeParameterFriendly(s1)
-140:        subLoadDB(s1)
+110:    strCommandLine = Command()
+130:    If strCommandLine <> "" Then
+131:        strCommandLine = DecodeParameterFriendly(strCommandLine)
+140:        subLoadDB(strCommandLine)
 170:    End If
         Exit Sub
 
@@ -150,7 +150,7 @@ L0:
         ' OleDbDataAdapter.Fill opens this connection if it is closed and closes it again
         ' afterwards.
         Dim MyConnection As New OleDbConnection
-        Dim Mycommand As OleDbDataAdapter
+        Dim MyDataAdapter As OleDbDataAdapter
         Dim ds As New DataSet
         ' Set to the first table of the result; the cube is made active only when Fill produced a
         ' table. An empty schema file leaves objSelectedFields Nothing and the cube inactive, but
@@ -216,12 +216,12 @@ L0:
         OfflineCubeFilePath = ""
 
         'Read the Schema file that matches all selected fields from the database
-290:    Dim s1 As String = My.Computer.FileSystem.ReadAllText(SchemaFilePath, System.Text.Encoding.Unicode)
+290:    Dim strSchemaText As String = My.Computer.FileSystem.ReadAllText(SchemaFilePath, System.Text.Encoding.Unicode)
 
         'IF the FILE is NOT empty then continue
-300:    If s1 <> "" Then
+300:    If strSchemaText <> "" Then
 310:        objSelectedFields = New cSelectedFields
-320:        strTempDBPath = objSelectedFields.FromString(s1)
+320:        strTempDBPath = objSelectedFields.FromString(strSchemaText)
 
             'Check if the Database still exists
 330:        If My.Computer.FileSystem.FileExists(strTempDBPath) = False Then
@@ -229,25 +229,25 @@ L0:
 350:            End
 360:        End If
 
-            Dim s3, s4 As Object
-370:        Dim s2 As String = ""
+            Dim arrTableNames, oTableName As Object
+370:        Dim strProvider As String = ""
 
             'Check if we have to connect to an Access 2007+ file or an Access 2000 based file
 380:        If Microsoft.VisualBasic.Right(LCase(strTempDBPath), 6) = ".accdb" Then
-390:            s2 = "Provider=Microsoft.ACE.OLEDB.12.0"
+390:            strProvider = "Provider=Microsoft.ACE.OLEDB.12.0"
 400:        Else
-410:            s2 = "Provider=Microsoft.Jet.OLEDB.4.0"
+410:            strProvider = "Provider=Microsoft.Jet.OLEDB.4.0"
 420:        End If
 
             'Build the connection string
-430:        MyConnection.ConnectionString = s2 & ";Data Source=" & strTempDBPath
+430:        MyConnection.ConnectionString = strProvider & ";Data Source=" & strTempDBPath
 
             'Build the Query based on all the field that are selected to be analysed
 440:
-450:        Mycommand = New OleDbDataAdapter(objSelectedFields.SQL, MyConnection)
+450:        MyDataAdapter = New OleDbDataAdapter(objSelectedFields.SQL, MyConnection)
 
             'Load The data in the DataSet
-460:        Mycommand.Fill(ds)
+460:        MyDataAdapter.Fill(ds)
 
             'Check if the DataSet has some data
 470:        If ds.Tables.Count > 0 Then
@@ -294,11 +294,11 @@ L0:
 690:                        strTableSimpleNameList = Replace(strTableSimpleNameList, ")", "")
 
                             'Split the result
-700:                        s3 = Split(strTableSimpleNameList, ",")
+700:                        arrTableNames = Split(strTableSimpleNameList, ",")
 
                             'Add the hierarchies for the composite hierarchy
-710:                        For Each s4 In s3
-720:                            strTableName = CStr(s4)
+710:                        For Each oTableName In arrTableNames
+720:                            strTableName = CStr(oTableName)
 
 730:                            objCubeHierarchy = TolapCube1.AddHierarchy(oField.FieldCaption, Mytable, strTableName, "", strTableName)
 
@@ -1432,7 +1432,7 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
         'Handle Some Errors
         On Error GoTo L0
         If TolapCube1.Active = False Then Return ""
-10:     Dim s1 As String = ""
+10:     Dim strFilePath As String = ""
 
 20:     With SaveFileDialog1
             If blnUnCompressed = True Then
@@ -1445,16 +1445,16 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 50:
 60:         .OverwritePrompt = True
 70:         If .ShowDialog() = DialogResult.OK Then
-80:             s1 = CStr(.FileName)
+80:             strFilePath = CStr(.FileName)
             End If
         End With
-100:    ShowSaveOfflineCubeToFile = CStr(s1)
+100:    ShowSaveOfflineCubeToFile = CStr(strFilePath)
 
-120:    If s1 <> "" Then
+120:    If strFilePath <> "" Then
             If blnUnCompressed = False Then
-130:            TolapCube1.SaveCompressed(CStr(s1))
+130:            TolapCube1.SaveCompressed(CStr(strFilePath))
             Else
-                TolapCube1.SaveUncompressed(CStr(s1))
+                TolapCube1.SaveUncompressed(CStr(strFilePath))
             End If
 140:    End If
         Exit Function
@@ -1473,7 +1473,7 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
     Private Function ShowOpenOfflineCubeFile(Optional ByVal strCubeFilePath As String = "") As Boolean
         'Handle Some Errors
         On Error GoTo L0
-10:     Dim s1 As String = ""
+10:     Dim strFilePath As String = ""
 
         If strCubeFilePath = "" Then
 20:         With OpenFileDialog1
@@ -1482,25 +1482,25 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 50:             .Multiselect = False
 60:
 70:             If .ShowDialog() = DialogResult.OK Then
-80:                 s1 = CStr(.FileName)
+80:                 strFilePath = CStr(.FileName)
                 End If
             End With
         Else
-81:         s1 = strCubeFilePath
+81:         strFilePath = strCubeFilePath
         End If
 
 90:     ShowOpenOfflineCubeFile = False
-100:    If s1 <> "" Then
-110:        If My.Computer.FileSystem.FileExists(CStr(s1)) = True Then
+100:    If strFilePath <> "" Then
+110:        If My.Computer.FileSystem.FileExists(CStr(strFilePath)) = True Then
 130:            objSelectedFields = Nothing
 140:            CurrentViewFilePath = ""
-141:            OfflineCubeFilePath = CStr(s1)
+141:            OfflineCubeFilePath = CStr(strFilePath)
 
 150:            ResetGrid()
 160:            ResetChart()
 
 250:            TolapCube1.Active = False
-240:            TolapCube1.Load(s1)
+240:            TolapCube1.Load(strFilePath)
 241:            TolapCube1.Active = True
 
 260:            TolapGrid1.Cube = TolapCube1
@@ -1556,7 +1556,7 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
     Private Function ShowSaveReportViewToFile() As String
         'Handle Some Errors
         On Error GoTo L0
-10:     Dim s1 As String = ""
+10:     Dim strFilePath As String = ""
 
 20:     With SaveFileDialog1
 30:         .Filter = "OLAP Report View (*.olapreport)|*.olapreport"
@@ -1564,11 +1564,11 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 50:
 60:         .OverwritePrompt = True
 70:         If .ShowDialog() = DialogResult.OK Then
-80:             s1 = CStr(.FileName)
+80:             strFilePath = CStr(.FileName)
             End If
         End With
 
-100:    ShowSaveReportViewToFile = CStr(s1)
+100:    ShowSaveReportViewToFile = CStr(strFilePath)
 
         Exit Function
 
