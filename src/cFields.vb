@@ -23,7 +23,6 @@ Public Class cSelectedFields
 90:     arrFields = Split(StringToParse, vbNewLine)
 
         Dim sqlJoin_FK As String
-        Dim sqlTable As String
         Dim fullPK_FK As String
         Dim field As String
         Dim arrPK_FK As Object
@@ -77,7 +76,6 @@ Public Class cSelectedFields
 
         fullPK_FK = ""
         field = ""
-        sqlTable = ""
         Dim coll As New Collection
 
 380:    If dicList.Count > 0 Then
@@ -210,8 +208,6 @@ L0:
         On Error GoTo L0
         Dim i As Integer
         Dim field As cSelectedField
-
-        Dim sPK_FK As String = ""
 
 100:
 110:    If dicList.Count > 0 Then

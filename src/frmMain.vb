@@ -505,8 +505,7 @@ L0:
 
 110:    TolapChart1.BeginUpdate()
 
-130:    For Each s2 As Object In colHierarchy.dicList
-135:        Dim oViewField As cViewField = CType(s2, cViewField)
+130:    For Each oViewField As cViewField In colHierarchy.dicList
 137:        If Not oViewField Is Nothing Then
 140:            Dim mh As THierarchy = TolapChart1.Dimensions.FindHierarchyByDisplayName(oViewField.DisplayName)
 150:            If Not mh Is Nothing Then
@@ -532,11 +531,10 @@ L0:
             End If
 340:    Next
 
-370:    For Each s2 As Object In colMeasure.dicList
+370:    For Each oViewField As cViewField In colMeasure.dicList
             ' When the list came from the chart, IsColumnField False puts a measure on columns and
             ' True puts it on rows. A list from the grid puts every measure on rows. Each measure
             ' found is made visible, and its MeasurePosition is copied into mm.Grid.AxesLayout.
-            Dim oViewField As cViewField = CType(s2, cViewField)
 380:        Dim mm As TMeasure = TolapChart1.Measures.FindByDisplayName(oViewField.DisplayName)
 390:        If Not mm Is Nothing Then
                 'Toggle between COL or Axis layout
@@ -581,8 +579,7 @@ L0:
 
 110:    TolapGrid1.BeginUpdate()
 
-130:    For Each s2 As Object In colHierarchy.dicList
-135:        Dim oViewField As cViewField = CType(s2, cViewField)
+130:    For Each oViewField As cViewField In colHierarchy.dicList
 
 140:        Dim mh As THierarchy = TolapGrid1.Dimensions.FindHierarchyByDisplayName(oViewField.DisplayName)
 
@@ -608,8 +605,7 @@ L0:
 300:        End If
 340:    Next
 
-370:    For Each s2 As Object In colMeasure.dicList
-380:        Dim oViewField As cViewField = CType(s2, cViewField)
+370:    For Each oViewField As cViewField In colMeasure.dicList
 390:        Dim mm As TMeasure = TolapGrid1.Measures.FindByDisplayName(oViewField.DisplayName)
 410:        If Not mm Is Nothing Then
 400:            mm.Grid.AxesLayout.MeasurePosition = oViewField.MeasurePosition
@@ -853,12 +849,11 @@ L0:
 
 200:    For Each obj_Measure As TMeasure In grdMeasures
 210:        If obj_Measure.IsActive Then
-211:            Dim nMeasurePosition As Integer = CInt(obj_Measure.Grid.AxesLayout.MeasurePosition)
 212:            Dim oMeasure As New cViewField
 
 213:            With oMeasure
 214:                .DisplayName = obj_Measure.DisplayName
-215:                .MeasurePosition = nMeasurePosition
+215:                .MeasurePosition = CInt(obj_Measure.Grid.AxesLayout.MeasurePosition)
 
 216:                If obj_Measure.Visible = False Then
 217:                    .IsColumnField = True
@@ -929,7 +924,6 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
     ''' </summary>
     Public Sub SaveCustomReport(ByVal strFullReportPath As String, ByRef colHierarchy As cViewFields, ByRef colMeasure As cViewFields, ByVal blnChartMode As Boolean)
         Dim strDB As String
-        Dim xmlAttrib1, xmlAttrib2, xmlAttrib3 As XmlAttribute
         Dim xmlTemplate As System.Xml.XmlNode
         ' Source is written as CStr(CInt(blnChartMode)): "-1" for the chart, "0" for the grid.
         Dim doc As XmlDocument
@@ -948,9 +942,6 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 360:    doc.AppendChild(doc.CreateProcessingInstruction("xml", "version=" & Chr(34) & "1.0" & Chr(34)))
 
 440:    xmlElem = doc.CreateElement("OSAVIEW")
-450:    xmlAttrib1 = doc.CreateAttribute("xmlns")
-460:    xmlAttrib2 = doc.CreateAttribute("xmlns:xsi")
-470:    xmlAttrib3 = doc.CreateAttribute("xsi:schemaLocation")
 
 480:    xmlElem.SetAttribute("xmlns", "http://www.peldenor.com/xml")
 490:    xmlElem.SetAttribute("xmlns:xsi", "http://www.w3.org/2001/XMLSchema-instance")
@@ -985,8 +976,7 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 730:    If colHierarchy.dicList.Count > 0 Then
 740:        xmlElem = doc.CreateElement("DIMENSIONS")
 
-750:        For Each s2 As Object In colHierarchy.dicList
-760:            Dim viewField As cViewField = CType(s2, cViewField)
+750:        For Each viewField As cViewField In colHierarchy.dicList
 770:            If viewField IsNot Nothing Then
 780:                xmlTemplate = xmlElem.AppendChild(doc.CreateElement("DIMENSION"))
 790:                xmlTemplate.InnerText = viewField.ToText
@@ -999,8 +989,7 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 850:    If colMeasure.dicList.Count > 0 Then
 860:        xmlElem = doc.CreateElement("MEASURES")
 
-870:        For Each s2 As Object In colMeasure.dicList
-880:            Dim viewField As cViewField = CType(s2, cViewField)
+870:        For Each viewField As cViewField In colMeasure.dicList
 890:            If viewField IsNot Nothing Then
 900:                xmlTemplate = xmlElem.AppendChild(doc.CreateElement("MEASURE"))
 910:                xmlTemplate.InnerText = viewField.ToText
@@ -1259,12 +1248,11 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 
 200:    For Each obj_Measure As TMeasure In grdMeasures
 210:        If obj_Measure.IsActive Then
-211:            Dim nMeasurePosition As Integer = CInt(obj_Measure.Grid.AxesLayout.MeasurePosition)
 212:            Dim oMeasure As New cViewField
 
 213:            With oMeasure
 214:                .DisplayName = obj_Measure.DisplayName
-215:                .MeasurePosition = nMeasurePosition
+215:                .MeasurePosition = CInt(obj_Measure.Grid.AxesLayout.MeasurePosition)
 
 216:                If obj_Measure.Visible = False Then
 217:                    .IsColumnField = True
@@ -1445,16 +1433,16 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 50:
 60:         .OverwritePrompt = True
 70:         If .ShowDialog() = DialogResult.OK Then
-80:             strFilePath = CStr(.FileName)
+80:             strFilePath = .FileName
             End If
         End With
-100:    ShowSaveOfflineCubeToFile = CStr(strFilePath)
+100:    ShowSaveOfflineCubeToFile = strFilePath
 
 120:    If strFilePath <> "" Then
             If blnUnCompressed = False Then
-130:            TolapCube1.SaveCompressed(CStr(strFilePath))
+130:            TolapCube1.SaveCompressed(strFilePath)
             Else
-                TolapCube1.SaveUncompressed(CStr(strFilePath))
+                TolapCube1.SaveUncompressed(strFilePath)
             End If
 140:    End If
         Exit Function
@@ -1482,7 +1470,7 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 50:             .Multiselect = False
 60:
 70:             If .ShowDialog() = DialogResult.OK Then
-80:                 strFilePath = CStr(.FileName)
+80:                 strFilePath = .FileName
                 End If
             End With
         Else
@@ -1491,10 +1479,10 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 
 90:     ShowOpenOfflineCubeFile = False
 100:    If strFilePath <> "" Then
-110:        If My.Computer.FileSystem.FileExists(CStr(strFilePath)) = True Then
+110:        If My.Computer.FileSystem.FileExists(strFilePath) = True Then
 130:            objSelectedFields = Nothing
 140:            CurrentViewFilePath = ""
-141:            OfflineCubeFilePath = CStr(strFilePath)
+141:            OfflineCubeFilePath = strFilePath
 
 150:            ResetGrid()
 160:            ResetChart()
@@ -1535,7 +1523,7 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 50:         .Multiselect = False
 60:
 70:         If .ShowDialog() = DialogResult.OK Then
-80:             strSelectedFilePath = CStr(.FileName)
+80:             strSelectedFilePath = .FileName
             End If
         End With
 
@@ -1564,11 +1552,11 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
 50:
 60:         .OverwritePrompt = True
 70:         If .ShowDialog() = DialogResult.OK Then
-80:             strFilePath = CStr(.FileName)
+80:             strFilePath = .FileName
             End If
         End With
 
-100:    ShowSaveReportViewToFile = CStr(strFilePath)
+100:    ShowSaveReportViewToFile = strFilePath
 
         Exit Function
 
@@ -1612,7 +1600,7 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
     ''' own unit.
     ''' </summary>
     Private Function FontToString(ByVal oFont As Font) As String
-        FontToString = CType(oFont.FontFamily.Name & "," & oFont.SizeInPoints.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & CInt(oFont.Style) & "," & oFont.Unit, String)
+        FontToString = oFont.FontFamily.Name & "," & oFont.SizeInPoints.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & CInt(oFont.Style) & "," & oFont.Unit
     End Function
 
     ''' <summary>
@@ -1650,37 +1638,37 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
             WriteGridSettings("CellCaptionView.AlignText", CStr(.OLAPExport.Options.CellCaptionView.AlignText))
             WriteGridSettings("CellCaptionView.Background", CStr(.OLAPExport.Options.CellCaptionView.Background.ToArgb))
             WriteGridSettings("CellCaptionView.BorderColor", CStr(.OLAPExport.Options.CellCaptionView.BorderColor.ToArgb))
-            WriteGridSettings("CellCaptionView.font", CStr(FontToString(.OLAPExport.Options.CellCaptionView.Font)))
+            WriteGridSettings("CellCaptionView.font", FontToString(.OLAPExport.Options.CellCaptionView.Font))
             WriteGridSettings("CellCaptionView.ForeColor", CStr(.OLAPExport.Options.CellCaptionView.ForeColor.ToArgb))
             WriteGridSettings("CellDataTotalView.AlignLine", CStr(.OLAPExport.Options.CellDataTotalView.AlignLine))
             WriteGridSettings("CellDataTotalView.AlignText", CStr(.OLAPExport.Options.CellDataTotalView.AlignText))
             WriteGridSettings("CellDataTotalView.Background", CStr(.OLAPExport.Options.CellDataTotalView.Background.ToArgb))
             WriteGridSettings("CellDataTotalView.BorderColor", CStr(.OLAPExport.Options.CellDataTotalView.BorderColor.ToArgb))
-            WriteGridSettings("CellDataTotalView.Font", CStr(FontToString(.OLAPExport.Options.CellDataTotalView.Font)))
+            WriteGridSettings("CellDataTotalView.Font", FontToString(.OLAPExport.Options.CellDataTotalView.Font))
             WriteGridSettings("CellDataTotalView.ForeColor", CStr(.OLAPExport.Options.CellDataTotalView.ForeColor.ToArgb))
             WriteGridSettings("CellDataView.AlignLine", CStr(.OLAPExport.Options.CellDataView.AlignLine))
             WriteGridSettings("CellDataView.AlignText", CStr(.OLAPExport.Options.CellDataView.AlignText))
             WriteGridSettings("CellDataView.Background", CStr(.OLAPExport.Options.CellDataView.Background.ToArgb))
             WriteGridSettings("CellDataView.BorderColor", CStr(.OLAPExport.Options.CellDataView.BorderColor.ToArgb))
-            WriteGridSettings("CellDataView.Font", CStr(FontToString(.OLAPExport.Options.CellDataView.Font)))
+            WriteGridSettings("CellDataView.Font", FontToString(.OLAPExport.Options.CellDataView.Font))
             WriteGridSettings("CellDataView.ForeColor", CStr(.OLAPExport.Options.CellDataView.ForeColor.ToArgb))
             WriteGridSettings("CellGroupView.AlignLine", CStr(.OLAPExport.Options.CellGroupView.AlignLine))
             WriteGridSettings("CellGroupView.AlignText", CStr(.OLAPExport.Options.CellGroupView.AlignText))
             WriteGridSettings("CellGroupView.Background", CStr(.OLAPExport.Options.CellGroupView.Background.ToArgb))
             WriteGridSettings("CellGroupView.BorderColor", CStr(.OLAPExport.Options.CellGroupView.BorderColor.ToArgb))
-            WriteGridSettings("CellGroupView.Font", CStr(FontToString(.OLAPExport.Options.CellGroupView.Font)))
+            WriteGridSettings("CellGroupView.Font", FontToString(.OLAPExport.Options.CellGroupView.Font))
             WriteGridSettings("CellGroupView.ForeColor", CStr(.OLAPExport.Options.CellGroupView.ForeColor.ToArgb))
             WriteGridSettings("CellMemberTotalView.AlignLine", CStr(.OLAPExport.Options.CellMemberTotalView.AlignLine))
             WriteGridSettings("CellMemberTotalView.AlignText", CStr(.OLAPExport.Options.CellMemberTotalView.AlignText))
             WriteGridSettings("CellMemberTotalView.Background", CStr(.OLAPExport.Options.CellMemberTotalView.Background.ToArgb))
             WriteGridSettings("CellMemberTotalView.BorderColor", CStr(.OLAPExport.Options.CellMemberTotalView.BorderColor.ToArgb))
-            WriteGridSettings("CellMemberTotalView.Font", CStr(FontToString(.OLAPExport.Options.CellMemberTotalView.Font)))
+            WriteGridSettings("CellMemberTotalView.Font", FontToString(.OLAPExport.Options.CellMemberTotalView.Font))
             WriteGridSettings("CellMemberTotalView.ForeColor", CStr(.OLAPExport.Options.CellMemberTotalView.ForeColor.ToArgb))
             WriteGridSettings("CellMemberView.AlignLine", CStr(.OLAPExport.Options.CellMemberView.AlignLine))
             WriteGridSettings("CellMemberView.AlignText", CStr(.OLAPExport.Options.CellMemberView.AlignText))
             WriteGridSettings("CellMemberView.Background", CStr(.OLAPExport.Options.CellMemberView.Background.ToArgb))
             WriteGridSettings("CellMemberView.BorderColor", CStr(.OLAPExport.Options.CellMemberView.BorderColor.ToArgb))
-            WriteGridSettings("CellMemberView.Font", CStr(FontToString(.OLAPExport.Options.CellMemberView.Font)))
+            WriteGridSettings("CellMemberView.Font", FontToString(.OLAPExport.Options.CellMemberView.Font))
             WriteGridSettings("CellMemberView.ForeColor", CStr(.OLAPExport.Options.CellMemberView.ForeColor.ToArgb))
         End With
 
@@ -1698,37 +1686,37 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
             WriteChartSettings("CellCaptionView.AlignText", CStr(.OLAPExport.Options.CellCaptionView.AlignText))
             WriteChartSettings("CellCaptionView.Background", CStr(.OLAPExport.Options.CellCaptionView.Background.ToArgb))
             WriteChartSettings("CellCaptionView.BorderColor", CStr(.OLAPExport.Options.CellCaptionView.BorderColor.ToArgb))
-            WriteChartSettings("CellCaptionView.font", CStr(FontToString(.OLAPExport.Options.CellCaptionView.Font)))
+            WriteChartSettings("CellCaptionView.font", FontToString(.OLAPExport.Options.CellCaptionView.Font))
             WriteChartSettings("CellCaptionView.ForeColor", CStr(.OLAPExport.Options.CellCaptionView.ForeColor.ToArgb))
             WriteChartSettings("CellDataTotalView.AlignLine", CStr(.OLAPExport.Options.CellDataTotalView.AlignLine))
             WriteChartSettings("CellDataTotalView.AlignText", CStr(.OLAPExport.Options.CellDataTotalView.AlignText))
             WriteChartSettings("CellDataTotalView.Background", CStr(.OLAPExport.Options.CellDataTotalView.Background.ToArgb))
             WriteChartSettings("CellDataTotalView.BorderColor", CStr(.OLAPExport.Options.CellDataTotalView.BorderColor.ToArgb))
-            WriteChartSettings("CellDataTotalView.Font", CStr(FontToString(.OLAPExport.Options.CellDataTotalView.Font)))
+            WriteChartSettings("CellDataTotalView.Font", FontToString(.OLAPExport.Options.CellDataTotalView.Font))
             WriteChartSettings("CellDataTotalView.ForeColor", CStr(.OLAPExport.Options.CellDataTotalView.ForeColor.ToArgb))
             WriteChartSettings("CellDataView.AlignLine", CStr(.OLAPExport.Options.CellDataView.AlignLine))
             WriteChartSettings("CellDataView.AlignText", CStr(.OLAPExport.Options.CellDataView.AlignText))
             WriteChartSettings("CellDataView.Background", CStr(.OLAPExport.Options.CellDataView.Background.ToArgb))
             WriteChartSettings("CellDataView.BorderColor", CStr(.OLAPExport.Options.CellDataView.BorderColor.ToArgb))
-            WriteChartSettings("CellDataView.Font", CStr(FontToString(.OLAPExport.Options.CellDataView.Font)))
+            WriteChartSettings("CellDataView.Font", FontToString(.OLAPExport.Options.CellDataView.Font))
             WriteChartSettings("CellDataView.ForeColor", CStr(.OLAPExport.Options.CellDataView.ForeColor.ToArgb))
             WriteChartSettings("CellGroupView.AlignLine", CStr(.OLAPExport.Options.CellGroupView.AlignLine))
             WriteChartSettings("CellGroupView.AlignText", CStr(.OLAPExport.Options.CellGroupView.AlignText))
             WriteChartSettings("CellGroupView.Background", CStr(.OLAPExport.Options.CellGroupView.Background.ToArgb))
             WriteChartSettings("CellGroupView.BorderColor", CStr(.OLAPExport.Options.CellGroupView.BorderColor.ToArgb))
-            WriteChartSettings("CellGroupView.Font", CStr(FontToString(.OLAPExport.Options.CellGroupView.Font)))
+            WriteChartSettings("CellGroupView.Font", FontToString(.OLAPExport.Options.CellGroupView.Font))
             WriteChartSettings("CellGroupView.ForeColor", CStr(.OLAPExport.Options.CellGroupView.ForeColor.ToArgb))
             WriteChartSettings("CellMemberTotalView.AlignLine", CStr(.OLAPExport.Options.CellMemberTotalView.AlignLine))
             WriteChartSettings("CellMemberTotalView.AlignText", CStr(.OLAPExport.Options.CellMemberTotalView.AlignText))
             WriteChartSettings("CellMemberTotalView.Background", CStr(.OLAPExport.Options.CellMemberTotalView.Background.ToArgb))
             WriteChartSettings("CellMemberTotalView.BorderColor", CStr(.OLAPExport.Options.CellMemberTotalView.BorderColor.ToArgb))
-            WriteChartSettings("CellMemberTotalView.Font", CStr(FontToString(.OLAPExport.Options.CellMemberTotalView.Font)))
+            WriteChartSettings("CellMemberTotalView.Font", FontToString(.OLAPExport.Options.CellMemberTotalView.Font))
             WriteChartSettings("CellMemberTotalView.ForeColor", CStr(.OLAPExport.Options.CellMemberTotalView.ForeColor.ToArgb))
             WriteChartSettings("CellMemberView.AlignLine", CStr(.OLAPExport.Options.CellMemberView.AlignLine))
             WriteChartSettings("CellMemberView.AlignText", CStr(.OLAPExport.Options.CellMemberView.AlignText))
             WriteChartSettings("CellMemberView.Background", CStr(.OLAPExport.Options.CellMemberView.Background.ToArgb))
             WriteChartSettings("CellMemberView.BorderColor", CStr(.OLAPExport.Options.CellMemberView.BorderColor.ToArgb))
-            WriteChartSettings("CellMemberView.Font", CStr(FontToString(.OLAPExport.Options.CellMemberView.Font)))
+            WriteChartSettings("CellMemberView.Font", FontToString(.OLAPExport.Options.CellMemberView.Font))
             WriteChartSettings("CellMemberView.ForeColor", CStr(.OLAPExport.Options.CellMemberView.ForeColor.ToArgb))
         End With
 

@@ -26,7 +26,6 @@ Module mRegistry
         ByVal SubKeyName As String, ByVal ValueName As String, ByVal Value As Object) _
         As Boolean
 
-        Dim ErrInfo As String = ""
         Dim Hive As Microsoft.Win32.RegistryKey = Nothing
         Dim Key As Microsoft.Win32.RegistryKey
 
@@ -169,7 +168,6 @@ Module mRegistry
 
         Dim HiveKey As Microsoft.Win32.RegistryKey = Nothing
         Dim RegKey As Microsoft.Win32.RegistryKey = Nothing
-        Dim strVal As String = ""
 
         ' Select the requested Hive
         Select Case Hive

@@ -80,9 +80,7 @@ ErrorHandler:
         oMsg = Nothing
     End Sub
     Public Function fncAppVersion() As String
-        Dim strVersion As String
-        strVersion = Application.ProductVersion
-        fncAppVersion = strVersion
+        fncAppVersion = Application.ProductVersion
     End Function
     ''' <summary>
     ''' The OutlookVersion() function will return a string of the version of Outlook being used. 

@@ -113,7 +113,6 @@ ErrorHandler:
         ' is absent, and nothing is created here.
         On Error GoTo ErrorHandler
 100:    Dim strSettingsFolderPath As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments
-110:    Dim strDestination As String = ""
 
 120:    strSettingsFolderPath = fncClearEndSlash(strSettingsFolderPath) & "\OLAP Statistics and Reporting\" & EncodeFolderPath(strDBPath) & "_" & strTableName & ".olapschema"
 
