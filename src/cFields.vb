@@ -20,7 +20,7 @@ Public Class cSelectedFields
         Dim i As Integer
 
 
-90:     arrFields = Split(StringToParse, vbNewLine)
+90:     arrFields = Split(StringToParse, ROW_SEPARATOR)
 
         Dim sqlJoin_FK As String
         Dim fullPK_FK As String
@@ -37,7 +37,7 @@ Public Class cSelectedFields
             ElseIf InStr(f, "Table:=") > 0 Then
 150:            TableName = Replace(f, "Table:=", "")
             ElseIf f <> "" Then
-160:            arr = Split(f, ";")
+160:            arr = Split(f, COLUMN_SEPARATOR)
 
 170:            newSelectedField = New cSelectedField
 

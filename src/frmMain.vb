@@ -156,12 +156,9 @@ L0:
         ' table. An empty schema file leaves objSelectedFields Nothing and the cube inactive, but
         ' grid and chart are still linked to it.
         Dim Mytable As New DataTable
-        ' PK_FK text that marks a field built from several tables. Such fields are handled in the
-        ' first pass over dicList and skipped in the second.
-        Dim strTBMode As String = "COMPOSITE"
-        ' PK_FK text that marks a calculated field. A calculated field with no function becomes a
-        ' Sum measure instead of a hierarchy.
-        Dim strCalcMode As String = "CALCULATED"
+        ' strCompositeTAG in PK_FK marks a field built from several tables. Such fields are handled
+        ' in the first pass over dicList and skipped in the second. strCalculatedTAG marks a
+        ' calculated field; one with no function becomes a Sum measure instead of a hierarchy.
         ' When defaultMeasureField is set, a measure named "Count" with the Count function is
         ' added before any other field.
         Dim objCubeMeasure As TCubeMeasure
@@ -276,7 +273,7 @@ L0:
 590:                    oField = objSelectedFields.dicList(h)
 
                         'Check if the field is part of a COMPOSITE hierarchy
-600:                    If InStr(oField.PK_FK, strTBMode) > 0 Then
+600:                    If InStr(oField.PK_FK, strCompositeTAG) > 0 Then
                             'This part will add a hierarchy for each table used for create the
                             'Composite hierarchy
 
@@ -290,7 +287,7 @@ L0:
 
                             'Remove the fields used for the composite hierarchy from the table list
 670:                        strTableSimpleNameList = Microsoft.VisualBasic.Left(oField.PK_FK, InStr(oField.PK_FK, "|") - 1)
-680:                        strTableSimpleNameList = Replace(strTableSimpleNameList, strTBMode & "(", "")
+680:                        strTableSimpleNameList = Replace(strTableSimpleNameList, strCompositeTAG & "(", "")
 690:                        strTableSimpleNameList = Replace(strTableSimpleNameList, ")", "")
 
                             'Split the result
@@ -335,7 +332,7 @@ L0:
 970:                    oField = objSelectedFields.dicList(h)
 
                         'Continue for non COMPOSITE fields
-980:                    If InStr(oField.PK_FK, strTBMode) = 0 Then
+980:                    If InStr(oField.PK_FK, strCompositeTAG) = 0 Then
 990:                        If oField.FieldName <> "" Then
                                 'If the defined field is a measurable one then create a measure inside the cube
 1000:                           If Not (Trim(oField.FunctionName) = "") And Not (UCase(oField.FunctionName) = "NONE") Then
@@ -355,7 +352,7 @@ L0:
 1080:                               AddDateHierarchy(oField.FieldCaption, oField.FieldCaption, Mytable)
 1090:                           Else
                                     'A calculated field without a function is added as a measure, otherwise as a hierarchy
-1100:                               If InStr(oField.PK_FK, strCalcMode) > 0 And (Trim(oField.FunctionName) = "" Or UCase(oField.FunctionName) = "NONE") Then
+1100:                               If InStr(oField.PK_FK, strCalculatedTAG) > 0 And (Trim(oField.FunctionName) = "" Or UCase(oField.FunctionName) = "NONE") Then
 1110:                                   objCubeMeasure = TolapCube1.AddMeasure(Mytable, oField.FieldCaption, oField.FieldCaption)
                                         'default format is nothing
 1120:                                   objCubeMeasure.DefaultFormat = ""
@@ -725,7 +722,7 @@ L0:
                         ' reloading and leaving everything unchanged. A reload goes through
                         ' GetDBSchemaFile and needs both a path and a table.
                         Dim strAnswer As MsgBoxResult
-550:                    strAnswer = MsgBox("The report view you selected is not related to the current cube data!" & vbCrLf & "Do you want to close the current cube and load the relevant cube from the database?", MsgBoxStyle.Question + MsgBoxStyle.OkCancel, "OLAP Statistics and Reporting")
+550:                    strAnswer = MsgBox("The report view you selected is not related to the current cube data!" & vbCrLf & "Do you want to close the current cube and load the relevant cube from the database?", MsgBoxStyle.Question + MsgBoxStyle.OkCancel, STRPRODUCTNAME)
 
 560:                    If strAnswer = MsgBoxResult.Ok Then
 570:                        blnReloadDB = True
@@ -742,13 +739,13 @@ L0:
 690:                        subLoadDB(strSchemaPath)
 700:                    Else
 710:                        CurrentViewFilePath = ""
-720:                        MsgBox("The OLAP Schema file for this view does not exist!", MsgBoxStyle.Critical, "OLAP Statistics and Reporting")
+720:                        MsgBox("The OLAP Schema file for this view does not exist!", MsgBoxStyle.Critical, STRPRODUCTNAME)
 730:                        Exit Sub
                         End If
 750:                End If
 760:            Else
 770:                CurrentViewFilePath = ""
-780:                MsgBox("Invalid OLAP View file!", MsgBoxStyle.Critical, "OLAP Statistics and Reporting")
+780:                MsgBox("Invalid OLAP View file!", MsgBoxStyle.Critical, STRPRODUCTNAME)
 790:                Exit Sub
                 End If
 810:        Else
@@ -756,7 +753,7 @@ L0:
                     'Table from offline cube file
 830:                If Microsoft.VisualBasic.Right(LCase(strDBPath), 11) = "offlinecube" Then
 840:                    If Not ShowOpenOfflineCubeFile(strDBPath) Then
-850:                        MsgBox("This OLAP report can't be opened because the offline cube from which the report was created, is not available!" & vbCrLf & vbCrLf & "Offline Cube: " & strDBPath, MsgBoxStyle.Critical, "OLAP Statistics and Reporting")
+850:                        MsgBox("This OLAP report can't be opened because the offline cube from which the report was created, is not available!" & vbCrLf & vbCrLf & "Offline Cube: " & strDBPath, MsgBoxStyle.Critical, STRPRODUCTNAME)
 860:                        GoTo Terminating
                         End If
                     End If
@@ -1323,8 +1320,8 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
         'Handle some Error
         On Error Resume Next
 
-        Dim strGridFilePath As String = fncClearEndSlash(GetOSASettingsFolder()) & "\GridUISettings.uinterface"
-        Dim strChartFilePath As String = fncClearEndSlash(GetOSASettingsFolder()) & "\ChartUISettings.uinterface"
+        Dim strGridFilePath As String = fncClearEndSlash(GetOSASettingsFolder()) & "\" & CONT_GRID_UI_SETTINGS_FILE
+        Dim strChartFilePath As String = fncClearEndSlash(GetOSASettingsFolder()) & "\" & CONT_CHART_UI_SETTINGS_FILE
 
         TolapGrid1.SaveAsXml(strGridFilePath)
         TolapChart1.SaveAsXml(strChartFilePath)
@@ -1340,8 +1337,8 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
         'Handle some Error
         On Error Resume Next
 
-        Dim strGridFilePath As String = fncClearEndSlash(GetOSASettingsFolder()) & "\GridUISettings.uinterface"
-        Dim strChartFilePath As String = fncClearEndSlash(GetOSASettingsFolder()) & "\ChartUISettings.uinterface"
+        Dim strGridFilePath As String = fncClearEndSlash(GetOSASettingsFolder()) & "\" & CONT_GRID_UI_SETTINGS_FILE
+        Dim strChartFilePath As String = fncClearEndSlash(GetOSASettingsFolder()) & "\" & CONT_CHART_UI_SETTINGS_FILE
 
         If My.Computer.FileSystem.FileExists(strGridFilePath) Then
             TolapGrid1.LoadDockFrom(strGridFilePath)

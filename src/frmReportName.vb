@@ -13,7 +13,7 @@ Public Class frmReportName
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
         strReportName = txtReport.Text
         If strReportName = "" Then
-            MsgBox("Please enter a valid name", MsgBoxStyle.Information, "OLAP Statistics and Reporting")
+            MsgBox("Please enter a valid name", MsgBoxStyle.Information, STRPRODUCTNAME)
         Else
             Me.Hide()
         End If

@@ -73,7 +73,7 @@ ErrorHandler:
 11250:      oMsg = Nothing
 11270:      If Err.Number Then
 11280:          MsgBox("Failed to send error email using MS Outlook!", MsgBoxStyle.Critical, _
-                       "OLAP Statistics and Reporting")
+                       STRPRODUCTNAME)
                 Err.Clear()
             End If
         End If
