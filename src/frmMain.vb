@@ -72,10 +72,6 @@ Public Class frmMain
     ''' </summary>
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strCommandLine As String = ""
-70:
-80:
-90:
-100:
         ' Runs before On Error GoTo L0 is set. OpenUISettings and ReadSettingsFromRegistry each
         ' use On Error Resume Next.
         Call OpenUISettings()
@@ -189,14 +185,6 @@ L0:
         'Handle some Error
         On Error GoTo L0
 100:    IsOfflineCubeMode = False
-110:
-120:
-130:
-140:
-150:
-160:
-170:
-180:
 
         'Reset the Grid and the Chart
 200:    Call ResetGrid()
@@ -880,8 +868,6 @@ L0:
 292:            strFullReportPath = ShowSaveReportViewToFile()
 293:            CurrentViewFilePath = ""
 294:        Else
-295:
-296:
                 'Ask for the report name
 301:            frmReportName.ShowDialog()
 311:            strReportFileName = frmReportName.strReportName
