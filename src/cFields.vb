@@ -23,7 +23,7 @@ Public Class cSelectedFields
 90:     arrFields = Split(StringToParse, ROW_SEPARATOR)
 
         Dim sqlJoin_FK As String
-        Dim fullPK_FK As String
+        Dim sqlFields As String
         Dim field As String
         Dim arrPK_FK As Object
         Dim arrCompositeFields
@@ -74,7 +74,7 @@ Public Class cSelectedFields
 340:    GetTablesDictionary()
 350:    GetPK_FK()
 
-        fullPK_FK = ""
+        sqlFields = ""
         field = ""
         Dim coll As New Collection
 
@@ -97,10 +97,10 @@ Public Class cSelectedFields
 
 470:                field = Replace(arrPK_FK(0), strCalculatedTAG, "")
 
-480:                If fullPK_FK = "" Then
-490:                    fullPK_FK = field
+480:                If sqlFields = "" Then
+490:                    sqlFields = field
                     Else
-510:                    fullPK_FK = fullPK_FK & "," & field
+510:                    sqlFields = sqlFields & "," & field
                     End If
 
 530:                ' If added as Composite - field contains the list of Tables - we need to process it separately
@@ -122,11 +122,11 @@ Public Class cSelectedFields
                     End If
 
                     '' Set fields for the query from the list of selected
-620:                If fullPK_FK = "" Then
+620:                If sqlFields = "" Then
 630:
-640:                    fullPK_FK = "[" & newSelectedField.FieldTable & "].[" & newSelectedField.FieldName & "] as [" & newSelectedField.FieldCaption & "]"
+640:                    sqlFields = "[" & newSelectedField.FieldTable & "].[" & newSelectedField.FieldName & "] as [" & newSelectedField.FieldCaption & "]"
                     Else
-660:                    fullPK_FK = fullPK_FK & ",[" & newSelectedField.FieldTable & "].[" & newSelectedField.FieldName & "] as [" & newSelectedField.FieldCaption & "]"
+660:                    sqlFields = sqlFields & ",[" & newSelectedField.FieldTable & "].[" & newSelectedField.FieldName & "] as [" & newSelectedField.FieldCaption & "]"
                     End If
                 End If
 
@@ -145,11 +145,11 @@ Public Class cSelectedFields
 720:                compField = CStr(coll(i))
 730:                If compField <> "" Then
 
-740:                    If InStr(fullPK_FK, compField) = 0 Then
-                            If fullPK_FK = "" Then
-                                fullPK_FK = compField
+740:                    If InStr(sqlFields, compField) = 0 Then
+                            If sqlFields = "" Then
+                                sqlFields = compField
                             Else
-                                fullPK_FK = fullPK_FK & "," & compField
+                                sqlFields = sqlFields & "," & compField
                             End If
                         End If
                     End If
@@ -158,7 +158,7 @@ Public Class cSelectedFields
 
 
             ' Building SELECT part of the string query
-760:        SQL = "SELECT " & fullPK_FK & " FROM " & Tables() & sqlJoin_FK
+760:        SQL = "SELECT " & sqlFields & " FROM " & Tables() & sqlJoin_FK
         End If
 780:    coll = Nothing
 790:    newSelectedField = Nothing

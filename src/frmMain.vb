@@ -1566,14 +1566,10 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
     ''' type.
     ''' </summary>
     Private Function ReadGridSettings(ByVal strRegField As String) As Object
-        Dim strTemp As String = ""
-
-        ReadGridSettings = ReadFromRegistry(RegistryHive.CurrentUser, "Software\PeldeNor\OLAPStatisticsReporting\GridSettings", strRegField, strTemp)
+        ReadGridSettings = ReadFromRegistry(RegistryHive.CurrentUser, "Software\PeldeNor\OLAPStatisticsReporting\GridSettings", strRegField)
     End Function
     Private Function ReadChartSettings(ByVal strRegField As String) As Object
-        Dim strTemp As String = ""
-
-        ReadChartSettings = ReadFromRegistry(RegistryHive.CurrentUser, "Software\PeldeNor\OLAPStatisticsReporting\ChartSettings", strRegField, strTemp)
+        ReadChartSettings = ReadFromRegistry(RegistryHive.CurrentUser, "Software\PeldeNor\OLAPStatisticsReporting\ChartSettings", strRegField)
     End Function
 
     ''' <summary>
@@ -1592,9 +1588,8 @@ L0:     modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl(
     ''' current font.
     ''' </summary>
     Private Function GetFontFromString(ByVal strFontString As String) As Font
-        Dim oTemp As Object = Split(strFontString, ",")
-        Dim objFont As New System.Drawing.Font(CStr(oTemp(0)), CSng(Val(oTemp(1))), CType(CInt(oTemp(2)), FontStyle), CType(CInt(oTemp(3)), GraphicsUnit))
-        GetFontFromString = objFont
+        Dim arrFontParts As Object = Split(strFontString, ",")
+        GetFontFromString = New System.Drawing.Font(CStr(arrFontParts(0)), CSng(Val(arrFontParts(1))), CType(CInt(arrFontParts(2)), FontStyle), CType(CInt(arrFontParts(3)), GraphicsUnit))
     End Function
 
     ''' <summary>
